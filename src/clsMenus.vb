@@ -8,7 +8,7 @@ Public Class clsMenus
     Private objHost As IControlCenter
 
     ' Our config form object
-    Private F As Form
+    Private F As frmOD
 
     ' This is so we can identify our plugin
     Public ReadOnly Property Name() As String Implements LabTech.Interfaces.IMenu.Name
@@ -51,7 +51,7 @@ Public Class clsMenus
     End Sub
 
     Public Sub ShowApprovalForm(ByVal sender As Object, ByVal e As EventArgs)
-        Dim F As New frmOD
+        F = New frmOD
         F.mobjHost = objHost
         F.Show()
         F.Visible = True

@@ -1,4 +1,4 @@
-' Jobs 1, 2, 3 and 15: the plug-in as the stand-in host loads, shows and unloads it.
+' Jobs 1, 2, 3, 14 and 15: the plug-in as the stand-in host loads, shows and unloads it.
 Public Class HostTests
 
     <Fact>
@@ -38,6 +38,15 @@ Public Class HostTests
             Assert.Empty(s.Window.Controls.OfType(Of TabControl)().Single().TabPages)
             Assert.True(s.Dashboard.Visible)
             Assert.Same(Host, s.Dashboard.mobjHost)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheHostUnloadsTheDashboard()
+        ResetDatabase()
+        Using s As New Session
+            s.Window.Close()
+            Assert.True(s.Dashboard.IsDisposed)
         End Using
     End Sub
 
