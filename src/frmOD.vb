@@ -19,19 +19,21 @@ Public Class frmOD
         ' The sizes are stored by SaveSetting on close. On first run they default to 1160 by 720.
         Me.Width = GetSetting("Operators Dashboard", "Settings", "Width", "1160")
         Me.Height = GetSetting("Operators Dashboard", "Settings", "Height", "720")
+        loadWidgets()
+        buildScriptMenu()
+    End Sub
+
+    Private Sub loadWidgets()
+        ' Old tiles are removed and the enabled rows read again, so that each refresh shows what
+        ' the table holds rather than appending.
+        flow.Controls.Clear()
+        widgetDictionary.Clear()
         Dim dt As DataSet = mobjHost.GetDataSet("select * from plugin_operators_dashboard where enabled=1")
         For Each dr As DataRow In dt.Tables(0).Rows
             ' Titles are the dictionary keys, so two enabled rows with the same title make Add
             ' throw.
             widgetDictionary.Add(dr.Item("title"), {dr.Item("valuequery").ToString, dr.Item("viewquery").ToString, dr.Item("backgroundcolor").ToString})
         Next
-        loadWidgets()
-        buildScriptMenu()
-    End Sub
-
-    Private Sub loadWidgets()
-        ' Old tiles are removed so that each refresh replaces them rather than appending.
-        flow.Controls.Clear()
         Me.Text = "Operators Dashboard - Last Updated " & DateTime.Now.ToShortTimeString
         For Each info As String In widgetDictionary.Keys
             addWidget(info.ToString)
@@ -64,6 +66,7 @@ Public Class frmOD
         panel.Controls.Add(lblTitle)
 
         Dim lblValue As New LinkLabel
+        lblValue.Text = results
         If Not widgetDictionary(title)(1) = "" Then
             ' The view query is stored as the LinkData of the first link. lblValue_Click reads it
             ' back from Links(0).
@@ -72,7 +75,6 @@ Public Class frmOD
         Else
             lblValue.Links.Clear()
         End If
-        lblValue.Text = results
         lblValue.AutoSize = False
         lblValue.Width = 205
         lblValue.Height = 145
