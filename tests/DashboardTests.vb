@@ -1,4 +1,4 @@
-' Jobs 4 to 13: the dashboard opened from the stand-in host's View menu.
+' Jobs 4 to 9 and 11 to 13: the dashboard opened from the stand-in host's View menu.
 Public Class DashboardTests
 
     Private Const ComputerList As String = "select ComputerID as `Computer ID`, Name from computers order by ComputerID"
@@ -50,7 +50,7 @@ Public Class DashboardTests
     <Fact>
     Public Sub TileWhoseListFailsShowsTheSearchError()
         Using s As New Session({"Bad list", "select 1", "select nothing from nowhere", "#80C0FF", 1})
-            Assert.Equal({"Search Error: There was an error loading that search."}, Answering({"OK"}, Sub() ClickTile(s, 0)))
+            Assert.Equal({"There was an error loading that search."}, s.Answering({"OK"}, Sub() ClickTile(s, 0)))
         End Using
     End Sub
 
@@ -80,8 +80,100 @@ Public Class DashboardTests
             Dim grid As DataGridView = s.Find("dvConfigure")
             grid.Rows(0).Cells("Title").Value = "New"
             grid.Rows(1).Cells("Enabled").Value = 1
-            Assert.Equal({"Refresh?: Do you want to refresh the dashboard with the new settings?"}, Answering({"Yes"}, Sub() s.Find("butSaveConfig").PerformClick()))
+            Assert.Equal({"Do you want to refresh the dashboard with the new settings?"}, s.Answering({"Yes"}, Sub() s.Find("butSaveConfig").PerformClick()))
             Assert.Equal({"New 1 #80C0FF", "Hidden 2 #FF8000"}, s.Tiles())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveKeepsQuotesAndBackslashesAndSkipsRowsWithoutValueQuery()
+        Using s As New Session({"On", "select 1", "", "#80C0FF", 1}, {"Off", "select 2", "", "#FF8000", 0})
+            s.Find("TabControl1").SelectedTab = s.Find("tabConfigure")
+            Dim config As DataTable = s.Find("dvConfigure").DataSource
+            config.Rows(0)("Title") = "O'Neil\x"
+            config.Rows(0)("ValueQuery") = "select 'it''s \ 1'"
+            config.Rows.Add("No query", "", "select 1", "#000000", 1)
+            s.Answering({"No"}, Sub() s.Find("butSaveConfig").PerformClick())
+            Assert.Equal({"O'Neil\x select 'it''s \ 1' 1", "Off select 2 0"}, Table("SELECT Title, ValueQuery, Enabled FROM plugin_operators_dashboard ORDER BY id"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveOfABadRowShowsTheSaveError()
+        Using s As New Session({"On", "select 1", "", "#80C0FF", 1})
+            s.Find("TabControl1").SelectedTab = s.Find("tabConfigure")
+            Dim config As DataTable = s.Find("dvConfigure").DataSource
+            config.Rows.Add("No Enabled", "select 1", "", "#000000", DBNull.Value)
+            Assert.Equal({"There was an error saving the data. Please check all fields and try again."}, s.Answering({"OK"}, Sub() s.Find("butSaveConfig").PerformClick()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScriptMenuNestsFoldersAndQueuesTheScriptOnEachSelectedComputer()
+        Execute("INSERT INTO scriptfolders VALUES (10, 0, 'Top'), (11, 10, 'Child')")
+        Execute("INSERT INTO lt_scripts VALUES (500, 11, 'Deep', 'g500')")
+        Execute("INSERT INTO scripts VALUES (501, 99, 'Orphan', 'g501'), (502, 10, 'Shallow', 'g502')")
+        Using s As New Session({"All", "select count(*) from computers", ComputerList, "#80C0FF", 1})
+            Dim top As MenuItem = CType(Internal(s.Dashboard, "menuScripts"), ContextMenu).MenuItems.Cast(Of MenuItem)().Single()
+            Assert.Equal("Top", top.Text)
+            Assert.Equal({"Child", "Shallow"}, top.MenuItems.Cast(Of MenuItem)().Select(Function(m) m.Text))
+            Dim deep As MenuItem = top.MenuItems(0).MenuItems.Cast(Of MenuItem)().Single()
+            Assert.Equal("Deep", deep.Text)
+            ClickTile(s, 0)
+            Dim grid As DataGridView = s.Find("dvGridResults")
+            grid.ClearSelection()
+            grid.Rows(0).Selected = True
+            grid.Rows(2).Selected = True
+            Assert.Equal({"Queue script Deep on 2 computer(s)?", "Parameters"}, s.Answering({"Yes", "OK"}, AddressOf deep.PerformClick, "fast|now"))
+            Assert.Equal({"1 500 fast|now", "3 500 fast|now"}, Table("SELECT ComputerID, ScriptID, Parameters FROM pendingscripts ORDER BY ComputerID"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportWritesTheHeaderAndEachRowToTheSheet()
+        Using s As New Session({"Two", "select 2", "select ComputerID as `Computer ID`, Name from computers where ComputerID < 3 order by ComputerID", "#80C0FF", 1})
+            ClickTile(s, 0)
+            Dim export As ComponentModel.BackgroundWorker = Internal(s.Dashboard, "bgExport")
+            Dim log As String = Capture(
+                Sub()
+                    s.Find("butExport").PerformClick()
+                    Dim giveUp As Date = Now.AddSeconds(10)
+                    While export.IsBusy AndAlso Now < giveUp
+                        Application.DoEvents()
+                    End While
+                End Sub)
+            Assert.Equal({"R1C1 = Computer ID", "R1C2 = Name", "R2C1 = 1", "R2C2 = ALPHA", "R3C1 = 2", "R3C2 = BETA"},
+                         log.Split({Environment.NewLine}, StringSplitOptions.None).Where(Function(l) l.StartsWith("Excel cell ")).Select(Function(l) l.Substring(11)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UpdateCheckSaysWhetherThePageHasANewerVersion()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim version As String = Path.GetTempFileName()
+        Call New Thread(Sub() UpdatePage.Serve(listener, version)) With {.IsBackground = True}.Start()
+        Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port)
+        Using s As New Session
+            s.Find("TabControl1").SelectedTab = s.Find("tabConfigure")
+            Dim check As Button = s.Find("butUpdate")
+            File.WriteAllText(version, "1.2")
+            Assert.StartsWith("There is an update available. You can get it from http://plugins.example/", s.Answering({"OK"}, AddressOf check.PerformClick).Single())
+            File.WriteAllText(version, "1.1")
+            Assert.Equal({"No new version found."}, s.Answering({"OK"}, AddressOf check.PerformClick))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SizeIsKeptFromOneOpeningToTheNext()
+        Dim size As Size
+        Using s As New Session
+            size = New Size(If(s.Dashboard.Width = 900, 950, 900), 650)
+            s.Dashboard.Size = size
+            s.Dashboard.Close()
+        End Using
+        Using s As New Session
+            Assert.Equal(size, s.Dashboard.Size)
         End Using
     End Sub
 

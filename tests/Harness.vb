@@ -52,40 +52,28 @@ Public Module Harness
         Return log.ToString()
     End Function
 
-    ' Runs the action while a timer answers each modal dialog that opens: it types the text into an
-    ' InputBox, then clicks the first of the buttons that the dialog has. Returns each dialog as
-    ' "caption: message".
-    Public Function Answering(ByVal buttons As String(), ByVal action As Action, Optional ByVal typed As String = "") As List(Of String)
-        Dim seen As New List(Of String)
-        Using timer As New Timer With {.Interval = 50, .Enabled = True}
-            AddHandler timer.Tick,
-                Sub()
-                    For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                        Dim message As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                        seen.Add(dialog.Text & ": " & If(message Is Nothing, "", message.GetValue(dialog)))
-                        For Each box As TextBox In dialog.Controls.OfType(Of TextBox)()
-                            box.Text = typed
-                        Next
-                        dialog.Controls.OfType(Of Button)().FirstOrDefault(Function(b) buttons.Contains(b.Text))?.PerformClick()
-                    Next
-                End Sub
-            action()
-        End Using
-        Return seen
+    ' Each row of the query's result, its values joined by spaces.
+    Public Function Table(ByVal sql As String) As String()
+        Return Host.GetDataSet(sql).Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) String.Join(" ", r.ItemArray)).ToArray()
     End Function
 
 End Module
 
 ' The stand-in host's window with the dashboard opened from View > Operators Dashboard, over the
-' dashboard rows given as {Title, ValueQuery, ViewQuery, BackgroundColor, Enabled}. Disposing it
-' closes every form that is still open.
+' dashboard rows given as {Title, ValueQuery, ViewQuery, BackgroundColor, Enabled}. While it is open
+' a timer answers each modal dialog, so that none can stop a test. Disposing it closes every form.
 Public Class Session
     Implements IDisposable
 
     Public ReadOnly Window As Form
     Public ReadOnly Dashboard As Object
+    Private ReadOnly watcher As New Windows.Forms.Timer With {.Interval = 50, .Enabled = True}
+    Private buttons As String() = {}
+    Private typed As String
+    Private seen As New List(Of String)
 
     Public Sub New(ParamArray rows As Object()())
+        AddHandler watcher.Tick, AddressOf Answer
         Window = HostProgram.CreateMainWindow(Host)
         For Each row As Object() In rows
             Execute("INSERT INTO plugin_operators_dashboard (Title, ValueQuery, ViewQuery, BackgroundColor, Enabled) VALUES (@p0, @p1, @p2, @p3, @p4)", row)
@@ -95,6 +83,31 @@ Public Class Session
         Application.DoEvents()
         Dashboard = Application.OpenForms("frmOD")
     End Sub
+
+    ' Types into an InputBox, then clicks the first of the buttons given to Answering that the
+    ' dialog has, or else closes it.
+    Private Sub Answer()
+        For Each dialog As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+            Dim message As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            seen.Add(If(message Is Nothing, dialog.Text, message.GetValue(dialog)))
+            For Each box As TextBox In dialog.Controls.OfType(Of TextBox)()
+                box.Text = typed
+            Next
+            Dim button As Button = dialog.Controls.OfType(Of Button)().FirstOrDefault(Function(b) buttons.Contains(b.Text))
+            If button Is Nothing Then dialog.Close() Else button.PerformClick()
+        Next
+    End Sub
+
+    ' Runs the action with those answers. Returns the message of each MsgBox and the caption of each
+    ' InputBox that opened.
+    Public Function Answering(ByVal buttons As String(), ByVal action As Action, Optional ByVal typed As String = "") As List(Of String)
+        Me.buttons = buttons
+        Me.typed = typed
+        seen = New List(Of String)
+        action()
+        Me.buttons = {}
+        Return seen
+    End Function
 
     Public Function Find(ByVal name As String) As Object
         Return Dashboard.Controls.Find(name, True)(0)
@@ -107,6 +120,7 @@ Public Class Session
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        watcher.Dispose()
         For Each open As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
             open.Close()
             open.Dispose()
