@@ -4,7 +4,7 @@
 # With --test it builds everything and runs the tests instead.
 set -e
 cd "$(dirname "$0")/.."
-mysqladmin ping --silent 2>/dev/null || service mariadb start
+mysqladmin ping --silent >/dev/null 2>&1 || service mariadb start
 mysql < stubs/Host/host.sql
 mysql -e "CREATE USER IF NOT EXISTS 'operators'@'localhost' IDENTIFIED BY 'operators'; GRANT ALL ON *.* TO 'operators'@'localhost';"
 if [ "$1" = --test ]; then
