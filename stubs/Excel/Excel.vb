@@ -88,11 +88,9 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub [Select]()
         End Sub
 
-        ' Clears the cells of the range.
+        ' Clears the sheet: the export deletes only the whole sheet's cells.
         Public Sub Delete()
-            For Each key As Tuple(Of Integer, Integer) In New List(Of Tuple(Of Integer, Integer))(sheet.Values.Keys)
-                If (row = 0 OrElse key.Item1 = row) AndAlso (column = 0 OrElse key.Item2 = column) Then sheet.Values.Remove(key)
-            Next
+            sheet.Values.Clear()
         End Sub
 
         ' Column widths are not kept.
