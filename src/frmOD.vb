@@ -30,9 +30,9 @@ Public Class frmOD
         widgetDictionary.Clear()
         Dim dt As DataSet = mobjHost.GetDataSet("select * from plugin_operators_dashboard where enabled=1")
         For Each dr As DataRow In dt.Tables(0).Rows
-            ' Titles are the dictionary keys, so two enabled rows with the same title make Add
-            ' throw.
-            widgetDictionary.Add(dr.Item("title"), {dr.Item("valuequery").ToString, dr.Item("viewquery").ToString, dr.Item("backgroundcolor").ToString})
+            ' Titles are the dictionary keys, so of two enabled rows with the same title the later
+            ' one is shown.
+            widgetDictionary(dr.Item("title")) = {dr.Item("valuequery").ToString, dr.Item("viewquery").ToString, dr.Item("backgroundcolor").ToString}
         Next
         Me.Text = "Operators Dashboard - Last Updated " & DateTime.Now.ToShortTimeString
         For Each info As String In widgetDictionary.Keys
@@ -111,19 +111,18 @@ Public Class frmOD
 
     Private Sub butSaveConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSaveConfig.Click
         Try
-            ' The table is emptied first and then refilled from the grid, so any row not in the
-            ' grid is lost.
-            Dim sql As String = "truncate table plugin_operators_dashboard;"
-            mobjHost.SetSQL(sql)
+            ' The table is emptied and then refilled from the grid in one transaction, so any row
+            ' not in the grid is lost, and a row that fails leaves the table as it was.
+            Dim sql As String = "start transaction; delete from plugin_operators_dashboard;"
             For Each row As DataGridViewRow In dvConfigure.Rows
                 ' Cells(1) is ValueQuery. A Nothing value equals "" in Visual Basic, so the empty
                 ' new-row line and rows without a value query are skipped.
                 If row.Cells(1).Value = "" Then Continue For
                 ' Backslashes are doubled before quotes are escaped, so the backslash added for a
                 ' quote is not doubled again. For example, O'Neil\x is written as O\'Neil\\x.
-                sql = "insert into plugin_operators_dashboard (Title,ValueQuery,ViewQuery,BackgroundColor,Enabled) values ('" & row.Cells("Title").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "','" & row.Cells("ValueQuery").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "','" & row.Cells("ViewQuery").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "','" & row.Cells("BackgroundColor").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "','" & row.Cells("Enabled").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "');"
-                mobjHost.SetSQL(sql)
+                sql &= "insert into plugin_operators_dashboard (Title,ValueQuery,ViewQuery,BackgroundColor,Enabled) values ('" & row.Cells("Title").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "','" & row.Cells("ValueQuery").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "','" & row.Cells("ViewQuery").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "','" & row.Cells("BackgroundColor").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "','" & row.Cells("Enabled").Value.ToString.Replace("\", "\\").Replace("'", "\'") & "');"
             Next
+            mobjHost.SetSQL(sql & "commit;")
             Dim answer As MsgBoxResult = MsgBox("Do you want to refresh the dashboard with the new settings?", MsgBoxStyle.YesNo, "Refresh?")
             If answer = MsgBoxResult.Yes Then loadWidgets()
         Catch
@@ -182,11 +181,11 @@ Public Class frmOD
 
         For Each dr As DataRow In dsS.Tables(0).Rows
             Dim script As New MenuItem
-            script.Name = dr.Item("ScriptID")
+            script.Name = "Script" & dr.Item("ScriptID")
             script.Text = dr.Item("ScriptName")
             script.Tag = dr.Item("ScriptID")
-            ' A script is attached only when exactly one menu item matches its FolderID, so
-            ' scripts with no matching folder never appear in the menu.
+            ' Script names differ from folder names, so only a folder can match the FolderID.
+            ' Scripts with no matching folder never appear in the menu.
             If menuScripts.MenuItems.Find(dr.Item("FolderID"), True).Length = 1 Then
                 Dim parentFolderS As MenuItem = menuScripts.MenuItems.Find(dr.Item("FolderID"), True)(0)
                 parentFolderS.MenuItems.Add(script)
@@ -204,9 +203,9 @@ Public Class frmOD
         Else
             Dim txtPassedParameters As String = InputBox("Enter the parameters you would like to pass to the script. This will apply to ALL computers selected. Separate parameters with a pipe |.", "Parameters", "")
             For Each dr As DataGridViewRow In dvGridResults.SelectedRows
-                ' clicked.Name holds the ScriptID set in buildScriptMenu. Every selected row must
+                ' clicked.Tag holds the ScriptID set in buildScriptMenu. Every selected row must
                 ' have a "Computer ID" cell.
-                mobjHost.QueueScript(dr.Cells("Computer ID").Value, LabTech.Interfaces.IDDataTypes.Computer, clicked.Name, txtPassedParameters, Now(), False)
+                mobjHost.QueueScript(dr.Cells("Computer ID").Value, LabTech.Interfaces.IDDataTypes.Computer, clicked.Tag, txtPassedParameters, Now(), False)
             Next
         End If
     End Sub
@@ -232,11 +231,15 @@ Public Class frmOD
     End Sub
 
     Private Sub butUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butUpdate.Click
-        checkForUpdates()
+        Try
+            checkForUpdates()
+        Catch
+            MsgBox("There was an error checking for updates.", MsgBoxStyle.Critical, "Update Error")
+        End Try
     End Sub
 
     Private Sub dvGridResults_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dvGridResults.MouseDoubleClick
-        If dvGridResults.Columns.Contains("Computer ID") And e.Button = MouseButtons.Left Then
+        If dvGridResults.Columns.Contains("Computer ID") And e.Button = MouseButtons.Left And dvGridResults.SelectedRows.Count > 0 Then
             ' The agent opens for the first selected row only.
             System.Diagnostics.Process.Start("labtech:open?computerid=" & dvGridResults.SelectedRows.Item(0).Cells("Computer ID").Value)
         End If
@@ -246,7 +249,7 @@ Public Class frmOD
         Dim dt As New DataTable
         dt = dvGridResults.DataSource
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        Dim row, col, colCount, rowCount, iCol As Int16
+        Dim row, col, colCount, rowCount, iCol As Integer
         'create new instance of excel
         Dim oXL As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.ApplicationClass
         Try
@@ -294,6 +297,6 @@ Public Class frmOD
 
     Private Sub butExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butExport.Click
         ' The export runs on bgExport so the click handler returns at once.
-        bgExport.RunWorkerAsync()
+        If Not bgExport.IsBusy Then bgExport.RunWorkerAsync()
     End Sub
 End Class

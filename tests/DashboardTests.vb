@@ -1,4 +1,4 @@
-' Jobs 4 to 9 and 11 to 13: the dashboard opened from the stand-in host's View menu.
+' Jobs 4 to 13: the dashboard opened from the stand-in host's View menu.
 Public Class DashboardTests
 
     Private Const ComputerList As String = "select ComputerID as `Computer ID`, Name from computers order by ComputerID"
@@ -33,8 +33,9 @@ Public Class DashboardTests
         Using s As New Session({"All", "select count(*) from computers", "", "#80C0FF", 1},
                                {"Off", "select 7", "", "#00C000", 0},
                                {"Broken", "select nothing from nowhere", "", "#C00000", 1},
-                               {"Two", "select 2", "", "#FF8000", 1})
-            Assert.Equal({"All 3 #80C0FF", "Two 2 #FF8000"}, s.Tiles())
+                               {"Two", "select 2", "", "#FF8000", 1},
+                               {"Two", "select 4", "", "#FF8000", 1})
+            Assert.Equal({"All 3 #80C0FF", "Two 4 #FF8000"}, s.Tiles())
         End Using
     End Sub
 
@@ -103,8 +104,10 @@ Public Class DashboardTests
         Using s As New Session({"On", "select 1", "", "#80C0FF", 1})
             s.Find("TabControl1").SelectedTab = s.Find("tabConfigure")
             Dim config As DataTable = s.Find("dvConfigure").DataSource
+            config.Rows(0)("Title") = "Changed"
             config.Rows.Add("No Enabled", "select 1", "", "#000000", DBNull.Value)
             Assert.Equal({"There was an error saving the data. Please check all fields and try again."}, s.Answering({"OK"}, Sub() s.Find("butSaveConfig").PerformClick()))
+            Assert.Equal({"On"}, Table("SELECT Title FROM plugin_operators_dashboard"))
         End Using
     End Sub
 
@@ -112,7 +115,7 @@ Public Class DashboardTests
     Public Sub ScriptMenuNestsFoldersAndQueuesTheScriptOnEachSelectedComputer()
         Execute("INSERT INTO scriptfolders VALUES (10, 0, 'Top'), (11, 10, 'Child')")
         Execute("INSERT INTO lt_scripts VALUES (500, 11, 'Deep', 'g500')")
-        Execute("INSERT INTO scripts VALUES (501, 99, 'Orphan', 'g501'), (502, 10, 'Shallow', 'g502')")
+        Execute("INSERT INTO scripts VALUES (501, 99, 'Orphan', 'g501'), (11, 10, 'Shallow', 'g0')")
         Using s As New Session({"All", "select count(*) from computers", ComputerList, "#80C0FF", 1})
             Dim top As MenuItem = CType(Internal(s.Dashboard, "menuScripts"), ContextMenu).MenuItems.Cast(Of MenuItem)().Single()
             Assert.Equal("Top", top.Text)
@@ -130,12 +133,23 @@ Public Class DashboardTests
     End Sub
 
     <Fact>
+    Public Sub DoubleClickWithNoRowSelectedOpensNothing()
+        Using s As New Session({"All", "select count(*) from computers", ComputerList, "#80C0FF", 1})
+            ClickTile(s, 0)
+            Dim grid As DataGridView = s.Find("dvGridResults")
+            grid.ClearSelection()
+            Internal(s.Dashboard, "dvGridResults_MouseDoubleClick", grid, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExportWritesTheHeaderAndEachRowToTheSheet()
         Using s As New Session({"Two", "select 2", "select ComputerID as `Computer ID`, Name from computers where ComputerID < 3 order by ComputerID", "#80C0FF", 1})
             ClickTile(s, 0)
             Dim export As ComponentModel.BackgroundWorker = Internal(s.Dashboard, "bgExport")
             Dim log As String = Capture(
                 Sub()
+                    s.Find("butExport").PerformClick()
                     s.Find("butExport").PerformClick()
                     Dim giveUp As Date = Now.AddSeconds(10)
                     While export.IsBusy AndAlso Now < giveUp
@@ -161,6 +175,11 @@ Public Class DashboardTests
             Assert.StartsWith("There is an update available. You can get it from http://plugins.example/", s.Answering({"OK"}, AddressOf check.PerformClick).Single())
             File.WriteAllText(version, "1.1")
             Assert.Equal({"No new version found."}, s.Answering({"OK"}, AddressOf check.PerformClick))
+            Dim closed As New TcpListener(IPAddress.Loopback, 0)
+            closed.Start()
+            WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", CType(closed.LocalEndpoint, IPEndPoint).Port)
+            closed.Stop()
+            Assert.Equal({"There was an error checking for updates."}, s.Answering({"OK"}, AddressOf check.PerformClick))
         End Using
     End Sub
 
