@@ -4,7 +4,7 @@
 
 Public Module Harness
 
-    Private Const Server As String = "Server=127.0.0.1;User ID=operators;Password=operators;TreatTinyAsBoolean=false"
+    Public Const Server As String = "Server=127.0.0.1;User ID=operators;Password=operators;TreatTinyAsBoolean=false"
     Public ReadOnly Host As New ControlCenter(Server & ";Database=operators_test")
 
     ' Makes the test database anew from the stand-in host's SQL file, without its sample rows and

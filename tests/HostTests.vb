@@ -13,7 +13,7 @@ Public Class HostTests
 
     <Fact>
     Public Sub FirstLoadLogsWhenTheTableCannotBeMade()
-        Dim log As String = Capture(Sub() HostProgram.LoadPlugins(New ControlCenter("Server=127.0.0.1;User ID=operators;Password=operators;Database=no_such_database")))
+        Dim log As String = Capture(Sub() HostProgram.LoadPlugins(New ControlCenter(Server & ";Database=no_such_database")))
         Assert.Contains("DoInitialSetup Error:", log)
     End Sub
 
