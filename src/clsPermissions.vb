@@ -12,11 +12,11 @@ Public Class clsPermissions
     ' The objects
     Private Sub DoInitialSetup()
         Try
-            Dim x As String
+            Dim existingTable As String
 
-            x = objHost.GetSQL("SHOW TABLES LIKE 'plugin_operators_dashboard';")
+            existingTable = objHost.GetSQL("SHOW TABLES LIKE 'plugin_operators_dashboard';")
 
-            If Not x Is Nothing AndAlso x = "-9999" Then
+            If Not existingTable Is Nothing AndAlso existingTable = "-9999" Then
                 Dim strSQL As String
                 strSQL = "CREATE TABLE `plugin_operators_dashboard` (  `id` int(11) NOT NULL AUTO_INCREMENT,  `Title` varchar(50) NOT NULL,  `ValueQuery` text NOT NULL,  `ViewQuery` text NOT NULL,  `BackgroundColor` varchar(7) NOT NULL DEFAULT '#FFFFFF',  `Enabled` tinyint(1) NOT NULL DEFAULT '1',  PRIMARY KEY (`id`)) ENGINE=InnoDB AUTO_INCREMENT=14 DEFAULT CHARSET=utf8"
                 objHost.SetSQL(strSQL)

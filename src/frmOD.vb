@@ -28,15 +28,15 @@ Public Class frmOD
         ' the table holds rather than appending.
         flow.Controls.Clear()
         widgetDictionary.Clear()
-        Dim dt As DataSet = mobjHost.GetDataSet("select * from plugin_operators_dashboard where enabled=1")
-        For Each dr As DataRow In dt.Tables(0).Rows
+        Dim ds As DataSet = mobjHost.GetDataSet("select * from plugin_operators_dashboard where enabled=1")
+        For Each dr As DataRow In ds.Tables(0).Rows
             ' Titles are the dictionary keys, so of two enabled rows with the same title the later
             ' one is shown.
             widgetDictionary(dr.Item("title")) = {dr.Item("valuequery").ToString, dr.Item("viewquery").ToString, dr.Item("backgroundcolor").ToString}
         Next
         Me.Text = "Operators Dashboard - Last Updated " & DateTime.Now.ToShortTimeString
-        For Each info As String In widgetDictionary.Keys
-            addWidget(info.ToString)
+        For Each title As String In widgetDictionary.Keys
+            addWidget(title)
         Next
     End Sub
 
@@ -246,8 +246,7 @@ Public Class frmOD
     End Sub
 
     Private Sub bgExport_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgExport.DoWork
-        Dim dt As New DataTable
-        dt = dvGridResults.DataSource
+        Dim dt As DataTable = dvGridResults.DataSource
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Dim row, col, colCount, rowCount, iCol As Integer
         'create new instance of excel

@@ -1,4 +1,4 @@
-' Jobs 4 to 13: the dashboard opened from the stand-in host's View menu.
+' The dashboard opened from the stand-in host's View menu.
 Public Class DashboardTests
 
     Private Const ComputerList As String = "select ComputerID as `Computer ID`, Name from computers order by ComputerID"

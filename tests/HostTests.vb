@@ -1,4 +1,4 @@
-' Jobs 1, 2, 3, 14 and 15: the plug-in as the stand-in host loads, shows and unloads it.
+' The plug-in as the stand-in host loads, shows and unloads it.
 Public Class HostTests
 
     <Fact>
